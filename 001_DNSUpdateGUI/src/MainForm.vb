@@ -95,6 +95,8 @@ Public Class MainForm
             Dim colPasswd As DataGridViewTextBoxColumn = Grid1.Columns("PasswordDataGridViewTextBoxColumn")
             Dim colNetIP As DataGridViewComboBoxColumn = Grid1.Columns("NetInterfaceIPDataGridViewTextBoxColumn")
 
+            ' A blank entry lets a host have no interface, as a saved host may.
+            colNetIP.Items.Add("")
             For Each NetIP In clDNS.Addresses
                 colNetIP.Items.Add(NetIP.ToString)
             Next
@@ -105,6 +107,8 @@ Public Class MainForm
 
         Dim comp As String = ""
 
+        ' Mono's grid drops the last row added while its new-row line shows, so that line is hidden meanwhile.
+        Grid1.AllowUserToAddRows = False
         If clDNS.vHosts.Length > 0 Then
             For Each vh In clDNS.vHosts
                 dr = dt.NewRow
@@ -124,6 +128,7 @@ Public Class MainForm
                 dt.Rows.Add(dr)
             Next
         End If
+        Grid1.AllowUserToAddRows = True
 
         SetButtons()
     End Sub
