@@ -36,7 +36,7 @@ Friend Module TestEnvironment
     End Sub
 End Module
 
-''' The web stand-in, with the account user:secret, for all the tests, which run one at a time
+''' The web stand-in, with the account user:secret and its CA trusted, for all the tests, which run one at a time
 Public Class WebStub
     Implements IDisposable
     Private Server As Process
@@ -46,6 +46,8 @@ Public Class WebStub
         File.Delete(Records)
         File.WriteAllText(Path.Combine(BinDir, "webstub-accounts"), "user:secret" & vbLf)
         Start()
+        ' The update servers answer over https with certificates from the stand-in's CA, which Mono must trust.
+        Process.Start("cert-sync", "--user " & Path.Combine(BinDir, "webstub-tls", "ca.pem")).WaitForExit()
     End Sub
 
     Friend Sub Start()
@@ -53,6 +55,7 @@ Public Class WebStub
         info.UseShellExecute = False
         info.EnvironmentVariables("WEBSTUB_ACCOUNTS") = Path.Combine(BinDir, "webstub-accounts")
         info.EnvironmentVariables("WEBSTUB_RECORDS") = Records
+        info.EnvironmentVariables("WEBSTUB_TLS") = Path.Combine(BinDir, "webstub-tls")
         Server = Process.Start(info)
         WaitFor(Function() Listening())
     End Sub

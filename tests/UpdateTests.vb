@@ -22,6 +22,12 @@ Public Class UpdateTests
         Assert.Equal(12345, read.CheckInterval)
         Assert.Equal({"0 ZoneEdit a.example.org user secret 127.0.0.2 127.0.0.9", "1 NoIP b.example.org u2 p2  "},
                      read.vHosts.Select(Function(h) String.Join(" ", h.AA, h.HostType, h.HostName, h.UseName, h.Pass, h.NetInfIP, h.LastUpdatedIP)))
+
+        ' A short line reads as blank fields and the hosts after it are kept.
+        WriteParams(60000, "NoIP,short.example.org,u2", "DynDNS,c.example.org,user,secret,,127.0.0.3")
+        read.ReadParams()
+        Assert.Equal({"0 NoIP short.example.org u2   ", "1 DynDNS c.example.org user secret  127.0.0.3"},
+                     read.vHosts.Select(Function(h) String.Join(" ", h.AA, h.HostType, h.HostName, h.UseName, h.Pass, h.NetInfIP, h.LastUpdatedIP)))
     End Sub
 
     <Fact>
@@ -42,11 +48,13 @@ Public Class UpdateTests
     <Fact>
     Public Sub WrongPasswordIsNotUpdated()
         WriteParams(60000, "DNSPark,wrong.example.org,user,bad,,")
+        Dim start As DateTime = DateTime.Now
         Dim dns As New clsDNSUpdate
         dns.InitClass()
 
         Assert.False(dns.CheckUpdateHost(0))
         Assert.Equal("", dns.vHosts(0).LastUpdatedIP)
+        Assert.Contains("Error: IP not updated for host=wrong.example.org  IP=127.0.0.1 Response=badauth", LogSince(start))
         Assert.Contains("DNSPark,wrong.example.org,user,bad,,", File.ReadAllText(ParamFile))
     End Sub
 

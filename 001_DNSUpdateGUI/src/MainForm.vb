@@ -68,9 +68,9 @@ Public Class MainForm
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
-        ' The box holds seconds and CheckInterval holds milliseconds, e.g. 60 becomes 60000.
+        ' The box holds seconds and CheckInterval holds milliseconds, e.g. 60 becomes 60000 and 1.5 becomes 1500.
         ' Non-numeric text keeps the previous interval.
-        If IsNumeric(txtCheckEvery.Text) Then clDNS.CheckInterval = CInt(txtCheckEvery.Text) * 1000
+        If IsNumeric(txtCheckEvery.Text) Then clDNS.CheckInterval = CInt(txtCheckEvery.Text * 1000)
 
         Save()
 

@@ -149,11 +149,14 @@ Public Class MainService
             Return
         End If
 
-        If clsUpdate.vHosts.Length > 0 Then
-            For j As Integer = 0 To clsUpdate.vHosts.Length - 1
-                clsUpdate.CheckUpdateHost(j)
-            Next
-        End If
+        ' One tick at a time, so a check slower than the interval is not run twice at once on the same hosts.
+        SyncLock Me
+            If clsUpdate.vHosts.Length > 0 Then
+                For j As Integer = 0 To clsUpdate.vHosts.Length - 1
+                    clsUpdate.CheckUpdateHost(j)
+                Next
+            End If
+        End SyncLock
     End Sub
 
     Private Sub _timer_Elapsed(sender As Object, e As ElapsedEventArgs)

@@ -33,15 +33,15 @@ Friend Class clsDNSUpdate
     Friend vHosts() As vHost = New vHost(-1) {}
 
 
-    Private NoIPUpdateURL As String = "http://dynupdate.no-ip.com/nic/update?hostname=$Host$&myip=$IP$"
-    Private DynDNSUpdateURL As String = "http://members.dyndns.org/nic/update?hostname=$Host$&myip=$IP$"
-    Private ChangeIPUpdateURL As String = "http://nic.ChangeIP.com/nic/update?hostname=$Host$&myip=$IP$"
-    Private DNSDynamicUpdateURL As String = "http://www.dnsdynamic.org/api/?hostname=$Host$&myip=$IP$"
-    Private HEdotNet As String = "http://dyn.dns.he.net/nic/update?hostname=$Host$&myip=$IP$"
-    Private ZoneEdit As String = "http://dynamic.zoneedit.com/auth/dynamic.html?host=$Host$&dnsto=$IP$"
-    Private DNSPark As String = "http://www.dnspark.net/api/dynamic/update.php?hostname=$Host$&ip=$IP$"
-    Private DNSoMatic As String = "http://updates.dnsomatic.com/nic/update?hostname=$Host$&myip=$IP$"
-    Private EasyDNS As String = "http://members.easydns.com/dyn/dyndns.php?hostname=$Host$&myip=$IP$"
+    Private NoIPUpdateURL As String = "https://dynupdate.no-ip.com/nic/update?hostname=$Host$&myip=$IP$"
+    Private DynDNSUpdateURL As String = "https://members.dyndns.org/nic/update?hostname=$Host$&myip=$IP$"
+    Private ChangeIPUpdateURL As String = "https://nic.ChangeIP.com/nic/update?hostname=$Host$&myip=$IP$"
+    Private DNSDynamicUpdateURL As String = "https://www.dnsdynamic.org/api/?hostname=$Host$&myip=$IP$"
+    Private HEdotNet As String = "https://dyn.dns.he.net/nic/update?hostname=$Host$&myip=$IP$"
+    Private ZoneEdit As String = "https://dynamic.zoneedit.com/auth/dynamic.html?host=$Host$&dnsto=$IP$"
+    Private DNSPark As String = "https://www.dnspark.net/api/dynamic/update.php?hostname=$Host$&ip=$IP$"
+    Private DNSoMatic As String = "https://updates.dnsomatic.com/nic/update?hostname=$Host$&myip=$IP$"
+    Private EasyDNS As String = "https://members.easydns.com/dyn/dyndns.php?hostname=$Host$&myip=$IP$"
 
     'GO Daddy API will require SOAP calls, which are complex
 
@@ -129,13 +129,18 @@ Friend Class clsDNSUpdate
         End Try
 
         Dim dyndnsRes As String = ""
-        Using xReader As XmlReader = XmlReader.Create(New StringReader(responseFromServer))
-            xReader.ReadToFollowing("body")
-            dyndnsRes = xReader.ReadElementContentAsString()
-        End Using
+        ' A page that is not the expected "<body>label: address</body>" gives "", as a failed request does.
+        Try
+            Using xReader As XmlReader = XmlReader.Create(New StringReader(responseFromServer))
+                xReader.ReadToFollowing("body")
+                dyndnsRes = xReader.ReadElementContentAsString()
+            End Using
 
 
-        Return dyndnsRes.Split(CChar(":"))(1).Trim
+            Return dyndnsRes.Split(CChar(":"))(1).Trim
+        Catch ex As Exception
+            Return ""
+        End Try
     End Function
 
     Private Function UpdateExternalIP(ByRef myHost As vHost, ByVal ip As String) As Boolean
@@ -207,6 +212,13 @@ Friend Class clsDNSUpdate
 
         res = responseFromServer
 
+        ' The providers answer a refused update with HTTP 200 and an error code as the body's first word.
+        Select Case res.Trim.Split(CChar(" "))(0)
+            Case "badauth", "!donator", "notfqdn", "nohost", "numhost", "abuse", "badagent", "dnserr", "911"
+                EventLog.WriteEntry("sytaRoDNSUpdateService", "Error: IP not updated for host=" & myHost.HostName & "  IP=" & ip & " Response=" & res, EventLogEntryType.Error)
+                Return False
+        End Select
+
 
         myHost.LastUpdatedIP = ip
         SaveParams()
@@ -275,7 +287,8 @@ Friend Class clsDNSUpdate
                 Dim n As Integer = CInt(paramFile.Split(CChar(vbCrLf))(j))
                 Dim inLine As String = ""
                 For y As Integer = 1 To n
-                    inLine = paramFile.Split(CChar(vbCrLf))(y + j).Trim
+                    ' The commas appended let a short line read its missing fields as blank, so no host is lost.
+                    inLine = paramFile.Split(CChar(vbCrLf))(y + j).Trim & ",,,,,"
                     Dim myHost As New vHost
                     myHost.HostType = inLine.Split(CChar(","))(0).Trim
                     myHost.HostName = inLine.Split(CChar(","))(1).Trim
