@@ -212,7 +212,7 @@ Friend Class clsDNSUpdate
 
         res = responseFromServer
 
-        ' The providers answer a refused update with HTTP 200 and an error code as the body's first word.
+        ' Providers of the dyndns2 protocol answer a refused update with HTTP 200 and an error code as the body's first word.
         Select Case res.Trim.Split(CChar(" "))(0)
             Case "badauth", "!donator", "notfqdn", "nohost", "numhost", "abuse", "badagent", "dnserr", "911"
                 EventLog.WriteEntry("sytaRoDNSUpdateService", "Error: IP not updated for host=" & myHost.HostName & "  IP=" & ip & " Response=" & res, EventLogEntryType.Error)
