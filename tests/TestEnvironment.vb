@@ -8,6 +8,7 @@ Friend Module TestEnvironment
     Friend ReadOnly BinDir As String = Path.GetDirectoryName(GetType(TestEnvironment).Assembly.Location)
     Friend ReadOnly ParamFile As String = Path.Combine(BinDir, "DNSUpdateParams.Ini")
     Friend ReadOnly Records As String = Path.Combine(BinDir, "webstub-records")
+    Friend ReadOnly WebStubTls As String = Path.Combine(BinDir, "webstub-tls")
 
     ''Writes DNSUpdateParams.Ini with one "Type,Host,User,Password,InterfaceIP,LastUpdatedIP" line a host
     Friend Sub WriteParams(ByVal interval As Integer, ByVal ParamArray hosts As String())
@@ -47,7 +48,7 @@ Public Class WebStub
         File.WriteAllText(Path.Combine(BinDir, "webstub-accounts"), "user:secret" & vbLf)
         Start()
         ' The update servers answer over https with certificates from the stand-in's CA, which Mono must trust.
-        Process.Start("cert-sync", "--user " & Path.Combine(BinDir, "webstub-tls", "ca.pem")).WaitForExit()
+        Process.Start("cert-sync", "--user " & Path.Combine(WebStubTls, "ca.pem")).WaitForExit()
     End Sub
 
     Friend Sub Start()
@@ -55,7 +56,7 @@ Public Class WebStub
         info.UseShellExecute = False
         info.EnvironmentVariables("WEBSTUB_ACCOUNTS") = Path.Combine(BinDir, "webstub-accounts")
         info.EnvironmentVariables("WEBSTUB_RECORDS") = Records
-        info.EnvironmentVariables("WEBSTUB_TLS") = Path.Combine(BinDir, "webstub-tls")
+        info.EnvironmentVariables("WEBSTUB_TLS") = WebStubTls
         Server = Process.Start(info)
         WaitFor(Function() Listening())
     End Sub

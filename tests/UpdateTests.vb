@@ -17,17 +17,18 @@ Public Class UpdateTests
         saved.SaveParams()
 
         Dim read As New clsDNSUpdate
+        Dim readHosts = Function() read.vHosts.Select(Function(h) String.Join(" ", h.AA, h.HostType, h.HostName, h.UseName, h.Pass, h.NetInfIP, h.LastUpdatedIP))
         read.ReadParams()
 
         Assert.Equal(12345, read.CheckInterval)
         Assert.Equal({"0 ZoneEdit a.example.org user secret 127.0.0.2 127.0.0.9", "1 NoIP b.example.org u2 p2  "},
-                     read.vHosts.Select(Function(h) String.Join(" ", h.AA, h.HostType, h.HostName, h.UseName, h.Pass, h.NetInfIP, h.LastUpdatedIP)))
+                     readHosts())
 
         ' A short line reads as blank fields and the hosts after it are kept.
         WriteParams(60000, "NoIP,short.example.org,u2", "DynDNS,c.example.org,user,secret,,127.0.0.3")
         read.ReadParams()
         Assert.Equal({"0 NoIP short.example.org u2   ", "1 DynDNS c.example.org user secret  127.0.0.3"},
-                     read.vHosts.Select(Function(h) String.Join(" ", h.AA, h.HostType, h.HostName, h.UseName, h.Pass, h.NetInfIP, h.LastUpdatedIP)))
+                     readHosts())
     End Sub
 
     <Fact>
