@@ -12,12 +12,12 @@ Public Class UpdateTests
     <Fact>
     Public Sub SavedParametersReadBack()
         Dim saved As New clsDNSUpdate With {.CheckInterval = 12345}
-        saved.vHosts = {New vHost With {.HostType = "ZoneEdit", .HostName = "a.example.org", .UseName = "user", .Pass = "secret", .NetInfIP = IPAddress.Parse("127.0.0.2"), .LastUpdatedIP = "127.0.0.9"},
-                        New vHost With {.HostType = "NoIP", .HostName = "b.example.org", .UseName = "u2", .Pass = "p2", .LastUpdatedIP = ""}}
+        saved.vHosts = {New vHost With {.HostType = "ZoneEdit", .HostName = "a.example.org", .UserName = "user", .Pass = "secret", .NetInfIP = IPAddress.Parse("127.0.0.2"), .LastUpdatedIP = "127.0.0.9"},
+                        New vHost With {.HostType = "NoIP", .HostName = "b.example.org", .UserName = "u2", .Pass = "p2", .LastUpdatedIP = ""}}
         saved.SaveParams()
 
         Dim read As New clsDNSUpdate
-        Dim readHosts = Function() read.vHosts.Select(Function(h) String.Join(" ", h.AA, h.HostType, h.HostName, h.UseName, h.Pass, h.NetInfIP, h.LastUpdatedIP))
+        Dim readHosts = Function() read.vHosts.Select(Function(h) String.Join(" ", h.Index, h.HostType, h.HostName, h.UserName, h.Pass, h.NetInfIP, h.LastUpdatedIP))
         read.ReadParams()
 
         Assert.Equal(12345, read.CheckInterval)

@@ -49,12 +49,12 @@ Public Class MainForm
                     ' Appending "" turns DBNull from blank cells into an empty string.
                     .HostType = rs("HostType") & ""
                     .HostName = rs("HostName") & ""
-                    .UseName = rs("UserName") & ""
+                    .UserName = rs("UserName") & ""
                     .Pass = rs("Password") & ""
                     ' NetInfIP stays Nothing when the cell is blank or not a valid address.
                     .NetInfIP = Nothing
                     Net.IPAddress.TryParse(rs("NetInterfaceIP") & "", .NetInfIP)
-                    .AA = arr
+                    .Index = arr
                 End With
 
                 ReDim Preserve .vHosts(arr)
@@ -114,7 +114,7 @@ Public Class MainForm
                 dr = dt.NewRow
                 dr("HostType") = vh.HostType
                 dr("HostName") = vh.HostName
-                dr("UserName") = vh.UseName
+                dr("UserName") = vh.UserName
                 dr("Password") = vh.Pass
                 ' Defaults to "" so rows without a saved interface hold no DBNull.
                 dr("NetInterfaceIP") = ""
@@ -175,7 +175,7 @@ Public Class MainForm
         End With
     End Sub
 
-    Private Sub WaitERP(ByVal sec As Object)
+    Private Sub WaitSeconds(ByVal sec As Object)
         ' sec is in seconds, e.g. 2 gives 2000 ms; DoEvents keeps the form painting while it
         ' waits.
         Dim ms As Integer = sec * 1000

@@ -104,7 +104,7 @@ Public Class MainService
         If clsUpdate.vHosts.Length > 0 Then
             info &= "Hosts found " & clsUpdate.vHosts.Length & vbCrLf
             For Each vh As vHost In clsUpdate.vHosts
-                info &= "Host:" & vh.AA & " " & vh.HostType & " " & vh.HostName & " " & If(vh.NetInfIP IsNot Nothing, vh.NetInfIP.ToString, "") & " LastUpdated:" & vh.LastUpdatedIP & " " & vbCrLf
+                info &= "Host:" & vh.Index & " " & vh.HostType & " " & vh.HostName & " " & If(vh.NetInfIP IsNot Nothing, vh.NetInfIP.ToString, "") & " LastUpdated:" & vh.LastUpdatedIP & " " & vbCrLf
 
             Next
 

@@ -9,11 +9,11 @@ Imports System.Reflection
 
 Friend Class vHost
 
-    Friend AA As Integer
+    Friend Index As Integer
 
     Friend HostType As String
     Friend HostName As String
-    Friend UseName As String
+    Friend UserName As String
     Friend Pass As String
     Friend NetInfIP As IPAddress
     Friend LastUpdatedIP As String
@@ -101,7 +101,7 @@ Friend Class clsDNSUpdate
             request.ServicePoint.ConnectionLeaseTimeout = 0
             request.KeepAlive = False
             request.ServicePoint.BindIPEndPointDelegate = _
-                New BindIPEndPoint(AddressOf BindIPEndPoint1)
+                New BindIPEndPoint(AddressOf BindToWorkIPAddress)
 
             request.Credentials = CredentialCache.DefaultCredentials
 
@@ -162,7 +162,7 @@ Friend Class clsDNSUpdate
 
         'GO Daddy API will require SOAP calls, which are complex
 
-        URI = URI.Replace("$User$", myHost.UseName)
+        URI = URI.Replace("$User$", myHost.UserName)
         URI = URI.Replace("$Pass$", myHost.Pass)
         URI = URI.Replace("$Host$", myHost.HostName)
         URI = URI.Replace("$IP$", ip)
@@ -180,12 +180,12 @@ Friend Class clsDNSUpdate
             request.ServicePoint.ConnectionLeaseTimeout = 0
             request.KeepAlive = False
             request.ServicePoint.BindIPEndPointDelegate = _
-                New BindIPEndPoint(AddressOf BindIPEndPoint1)
+                New BindIPEndPoint(AddressOf BindToWorkIPAddress)
 
             request.UserAgent = "sytaRoDNSUpdater"
             request.Accept = "*/*"
 
-            request.Credentials = New NetworkCredential(myHost.UseName, myHost.Pass)
+            request.Credentials = New NetworkCredential(myHost.UserName, myHost.Pass)
 
 
             response = CType(request.GetResponse(), HttpWebResponse)
@@ -227,7 +227,7 @@ Friend Class clsDNSUpdate
         Return True
     End Function
 
-    Private Function BindIPEndPoint1(ByVal servicePoint As ServicePoint, _
+    Private Function BindToWorkIPAddress(ByVal servicePoint As ServicePoint, _
         ByVal remoteEndPoint As IPEndPoint, ByVal retryCount As Integer) As IPEndPoint
 
         If WorkIPAddress Is Nothing Then
@@ -292,12 +292,12 @@ Friend Class clsDNSUpdate
                     Dim myHost As New vHost
                     myHost.HostType = inLine.Split(CChar(","))(0).Trim
                     myHost.HostName = inLine.Split(CChar(","))(1).Trim
-                    myHost.UseName = inLine.Split(CChar(","))(2).Trim
+                    myHost.UserName = inLine.Split(CChar(","))(2).Trim
                     myHost.Pass = inLine.Split(CChar(","))(3).Trim
                     myHost.NetInfIP = Nothing
                     Net.IPAddress.TryParse(inLine.Split(CChar(","))(4).Trim, myHost.NetInfIP)
                     myHost.LastUpdatedIP = inLine.Split(CChar(","))(5).Trim
-                    myHost.AA = cnt
+                    myHost.Index = cnt
                     ReDim Preserve vHosts(cnt)
                     vHosts(cnt) = myHost
                     cnt += 1
@@ -324,7 +324,7 @@ Friend Class clsDNSUpdate
                 With vHosts(x)
                     s = .HostType
                     s &= "," & .HostName
-                    s &= "," & .UseName
+                    s &= "," & .UserName
                     s &= "," & .Pass
                     If .NetInfIP IsNot Nothing Then
                         s &= "," & .NetInfIP.ToString
