@@ -105,8 +105,6 @@ Public Class MainForm
         ' Shows seconds; / gives a Double, so 1500 ms shows as 1.5.
         txtCheckEvery.Text = clDNS.CheckInterval / 1000
 
-        Dim comp As String = ""
-
         ' Mono's grid drops the last row added while its new-row line shows, so that line is hidden meanwhile.
         Grid1.AllowUserToAddRows = False
         If clDNS.vHosts.Length > 0 Then

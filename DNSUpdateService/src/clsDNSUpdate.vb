@@ -86,7 +86,6 @@ Friend Class clsDNSUpdate
 
     Friend Function GetExternalIP(ByRef myHost As vHost) As String
         WorkIPAddress = myHost.NetInfIP
-        Dim res As String
         Dim CheckIp As String = "http://checkip.dyndns.com/"
         Dim request As HttpWebRequest = Nothing
         Dim responseFromServer As String = ""
@@ -122,8 +121,7 @@ Friend Class clsDNSUpdate
 
 
         Catch ex As Exception
-            res = ""
-            Return res
+            Return ""
         Finally
             Threading.Thread.Sleep(100)
         End Try
@@ -137,7 +135,7 @@ Friend Class clsDNSUpdate
             End Using
 
 
-            Return dyndnsRes.Split(CChar(":"))(1).Trim
+            Return dyndnsRes.Split(":"c)(1).Trim
         Catch ex As Exception
             Return ""
         End Try
@@ -145,7 +143,6 @@ Friend Class clsDNSUpdate
 
     Private Function UpdateExternalIP(ByRef myHost As vHost, ByVal ip As String) As Boolean
         WorkIPAddress = myHost.NetInfIP
-        Dim res As String
 
         Dim URI As String = ""
         If myHost.HostType = "DynDNS" Then URI = DynDNSUpdateURL
@@ -210,19 +207,17 @@ Friend Class clsDNSUpdate
             Threading.Thread.Sleep(100)
         End Try
 
-        res = responseFromServer
-
         ' Providers of the dyndns2 protocol answer a refused update with HTTP 200 and an error code as the body's first word.
-        Select Case res.Trim.Split(CChar(" "))(0)
+        Select Case responseFromServer.Trim.Split(" "c)(0)
             Case "badauth", "!donator", "notfqdn", "nohost", "numhost", "abuse", "badagent", "dnserr", "911"
-                EventLog.WriteEntry("sytaRoDNSUpdateService", "Error: IP not updated for host=" & myHost.HostName & "  IP=" & ip & " Response=" & res, EventLogEntryType.Error)
+                EventLog.WriteEntry("sytaRoDNSUpdateService", "Error: IP not updated for host=" & myHost.HostName & "  IP=" & ip & " Response=" & responseFromServer, EventLogEntryType.Error)
                 Return False
         End Select
 
 
         myHost.LastUpdatedIP = ip
         SaveParams()
-        EventLog.WriteEntry("sytaRoDNSUpdateService", "IP updated for host=" & myHost.HostName & "  IP=" & ip & " Response=" & res, EventLogEntryType.Information)
+        EventLog.WriteEntry("sytaRoDNSUpdateService", "IP updated for host=" & myHost.HostName & "  IP=" & ip & " Response=" & responseFromServer, EventLogEntryType.Information)
 
         Return True
     End Function
@@ -268,35 +263,32 @@ Friend Class clsDNSUpdate
     End Sub
 
     Private Function GetParamFile() As String
-        Dim assy As [Assembly] = [Assembly].GetExecutingAssembly()
-        Dim fileConfig As String = assy.Location.ToString
-        Return Path.GetDirectoryName(fileConfig) & "\DNSUpdateParams.Ini"
+        Return Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location) & "\DNSUpdateParams.Ini"
     End Function
 
     Friend Sub ReadParams()
         Try
-            Dim paramFile As String = ""
-            paramFile = File.ReadAllText(GetParamFile)
+            Dim paramFile As String = File.ReadAllText(GetParamFile)
             If paramFile.StartsWith("version:001") Then
-                If IsNumeric(paramFile.Split(CChar(vbCrLf))(1).Trim) Then
-                    CheckInterval = CInt(paramFile.Split(CChar(vbCrLf))(1).Trim)
+                If IsNumeric(paramFile.Split(ControlChars.Cr)(1).Trim) Then
+                    CheckInterval = CInt(paramFile.Split(ControlChars.Cr)(1).Trim)
                 End If
                 Dim j As Integer = 3 '' skip 3 lines
                 Dim cnt As Integer = 0
                 ReDim vHosts(-1)
-                Dim n As Integer = CInt(paramFile.Split(CChar(vbCrLf))(j))
+                Dim n As Integer = CInt(paramFile.Split(ControlChars.Cr)(j))
                 Dim inLine As String = ""
                 For y As Integer = 1 To n
                     ' The commas appended let a short line read its missing fields as blank, so no host is lost.
-                    inLine = paramFile.Split(CChar(vbCrLf))(y + j).Trim & ",,,,,"
+                    inLine = paramFile.Split(ControlChars.Cr)(y + j).Trim & ",,,,,"
                     Dim myHost As New vHost
-                    myHost.HostType = inLine.Split(CChar(","))(0).Trim
-                    myHost.HostName = inLine.Split(CChar(","))(1).Trim
-                    myHost.UserName = inLine.Split(CChar(","))(2).Trim
-                    myHost.Pass = inLine.Split(CChar(","))(3).Trim
+                    myHost.HostType = inLine.Split(","c)(0).Trim
+                    myHost.HostName = inLine.Split(","c)(1).Trim
+                    myHost.UserName = inLine.Split(","c)(2).Trim
+                    myHost.Pass = inLine.Split(","c)(3).Trim
                     myHost.NetInfIP = Nothing
-                    Net.IPAddress.TryParse(inLine.Split(CChar(","))(4).Trim, myHost.NetInfIP)
-                    myHost.LastUpdatedIP = inLine.Split(CChar(","))(5).Trim
+                    Net.IPAddress.TryParse(inLine.Split(","c)(4).Trim, myHost.NetInfIP)
+                    myHost.LastUpdatedIP = inLine.Split(","c)(5).Trim
                     myHost.Index = cnt
                     ReDim Preserve vHosts(cnt)
                     vHosts(cnt) = myHost
@@ -310,9 +302,7 @@ Friend Class clsDNSUpdate
 
     Friend Sub SaveParams()
         Dim scache As String = "version:001" & vbCrLf
-        Dim n2 As Integer
-        Dim isn As Boolean = Integer.TryParse(CStr(CheckInterval), n2)
-        scache &= IIf(isn, n2, 60000) & vbCrLf
+        scache &= CheckInterval & vbCrLf
         scache &= vbCrLf
 
 
